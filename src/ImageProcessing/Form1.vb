@@ -74,10 +74,9 @@ Public Class Form1
     '############## MENU FILE OPEN ##############
     Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
         Try
-            zoom = 0
             OpenFileDialog1.Filter = "Images|*.GIF;*.TIF;*.JPG"
-            OpenFileDialog1.ShowDialog()
-            If OpenFileDialog1.FileName = "" Then
+            ' The dialog keeps the last file name after Cancel, so only OK may load it.
+            If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
                 Exit Sub
             End If
 
@@ -85,6 +84,7 @@ Public Class Form1
             ' falls into the empty Catch, leaving the previous picture.
             PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
 
+            zoom = 0
             w = PictureBox1.Image.Width
             h = PictureBox1.Image.Height
             ' Matching the control to the bitmap makes StretchImage show it at 1:1.
