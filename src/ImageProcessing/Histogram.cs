@@ -154,6 +154,62 @@ namespace ImageProcessing
 			}
 		}
 
+		/// <summary>
+		/// Counts every pixel of bmp into the bins of the channels asked for, after clearing them.
+		/// The gray bin is the luma that Equalize and Normalize look up.
+		/// </summary>
+		public unsafe void CalcHistogram( Bitmap bmp, bool red, bool green, bool blue, bool gray )
+		{
+			Reset( red, green, blue, gray );
+
+			BitmapData bmpData = bmp.LockBits( new Rectangle( 0, 0, 
+				bmp.Width, bmp.Height ), 
+				ImageLockMode.ReadOnly, 
+				PixelFormat.Format24bppRgb );
+			
+			byte * scan = (byte *)(void *)bmpData.Scan0;
+			int nOffset = bmpData.Stride - bmp.Width * 3;
+
+			RGB rgb;
+
+			for( int y = 0; y < bmp.Height; ++y )
+			{
+				for( int x = 0; x < bmp.Width; ++x )
+				{
+					rgb.R = scan[2];
+					rgb.G = scan[1];
+					rgb.B = scan[0];
+
+					if( red )
+						m_ulHistogramRed[rgb.R]++;
+					if( green )
+						m_ulHistogramGreen[rgb.G]++;
+					if( blue )
+						m_ulHistogramBlue[rgb.B]++;
+					if( gray )
+						m_ulHistogramGray[Histogram.RGBtoYUV( rgb ).R]++;
+
+					scan += 3;
+				}
+
+				scan += nOffset;
+			}
+
+			bmp.UnlockBits( bmpData );
+
+			for( int i = 0; i < 256; i++ )
+			{
+				if( red )
+					m_ulMax = Math.Max( m_ulMax, m_ulHistogramRed[i] );
+				if( green )
+					m_ulMax = Math.Max( m_ulMax, m_ulHistogramGreen[i] );
+				if( blue )
+					m_ulMax = Math.Max( m_ulMax, m_ulHistogramBlue[i] );
+				if( gray )
+					m_ulMax = Math.Max( m_ulMax, m_ulHistogramGray[i] );
+			}
+		}
+
 		private void OnHistogramCancel( object sender, System.ComponentModel.CancelEventArgs cea )
         {
 			bShowed = false;

@@ -1297,6 +1297,8 @@ namespace ImageProcessing
 		{
 			OpenImage();
 			panelMain.Invalidate();
+			m_histogram.CalcHistogram(bmp, true, true,true, true);
+			m_histogram.Refresh();
 		}
 
 		private void menuItemExit_Click(object sender, System.EventArgs e)
@@ -1394,7 +1396,15 @@ namespace ImageProcessing
 		}		
 		private void menuItemContent_Click(object sender, System.EventArgs e)
 		{
-			
+			MessageBox.Show("File: New, Open and Exit.\n" +
+				"Edit: Undo and Redo.\n" +
+				"Histogram: Stretch, Equalize, Normalize and Show.\n" +
+				"Filter: Mean, Median, Gaussian and a custom 3x3 filter.\n" +
+				"Edge detection: Sobel, Prewitt, Laplace and LOG masks.\n" +
+				"Image Transformation: FFT Forward and Backward.\n" +
+				"Toolbar: New, Open, Save, Undo, Redo, Zoom, Histogram, Grayscale, Colour filters, About and Exit.\n" +
+				"Right click on the picture: the colour filters.",
+				"Contents",MessageBoxButtons.OK,MessageBoxIcon.Information);
 		}
 
 
@@ -1658,7 +1668,8 @@ namespace ImageProcessing
 			arrUndoBimap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			// The histogram is recalculated here only while m_bCalcHistogram is set, and the flag
-			// is then cleared. Otherwise the statistics last computed by the dispatcher are used.
+			// is then cleared. Otherwise the statistics last computed by the dispatcher, the
+			// toolbar or File > Open are used.
 			if(m_bCalcHistogram)
 			{
 				m_histogram.CalcHistogram(bmp,true,true,true,true);
