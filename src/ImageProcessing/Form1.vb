@@ -80,9 +80,11 @@ Public Class Form1
                 Exit Sub
             End If
 
-            ' Image.FromFile keeps the file open while the image is in use, and a load failure
-            ' falls into the empty Catch, leaving the previous picture.
-            PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
+            ' A copy is shown, as Sharpen and Smooth show one: Mono does not paint a 24-bit picture
+            ' from a file at its own size. Image.FromFile keeps the file open until the loaded
+            ' image is collected, and a load failure falls into the empty Catch, leaving the
+            ' previous picture.
+            PictureBox1.Image = New Bitmap(Image.FromFile(OpenFileDialog1.FileName))
 
             zoom = 0
             w = PictureBox1.Image.Width
@@ -148,8 +150,11 @@ Public Class Form1
     Private Sub RotateLeftToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateLeftToolStripMenuItem.Click
         If PictureBox1.Image IsNot Nothing Then
             ' Rotating swaps the bitmap's width and height, so the control's sides are swapped to
-            ' keep the aspect ratio under StretchImage.
-            PictureBox1.Image.RotateFlip(System.Drawing.RotateFlipType.Rotate270FlipNone)
+            ' keep the aspect ratio under StretchImage. Each turn and flip works on a fresh clone:
+            ' under Mono, RotateFlip of a picture already painted crashes or does nothing.
+            Dim turned As Image = PictureBox1.Image.Clone()
+            turned.RotateFlip(System.Drawing.RotateFlipType.Rotate270FlipNone)
+            PictureBox1.Image = turned
             Dim aux As Integer = PictureBox1.Width
             PictureBox1.Width = PictureBox1.Height
             PictureBox1.Height = aux
@@ -161,7 +166,9 @@ Public Class Form1
     '############## MENU ROTATE RIGHT ##############
     Private Sub RotateRightToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateRightToolStripMenuItem.Click
         If PictureBox1.Image IsNot Nothing Then
-            PictureBox1.Image.RotateFlip(System.Drawing.RotateFlipType.Rotate90FlipNone)
+            Dim turned As Image = PictureBox1.Image.Clone()
+            turned.RotateFlip(System.Drawing.RotateFlipType.Rotate90FlipNone)
+            PictureBox1.Image = turned
             Dim aux As Integer = PictureBox1.Width
             PictureBox1.Width = PictureBox1.Height
             PictureBox1.Height = aux
@@ -173,7 +180,9 @@ Public Class Form1
     '############## MENU FLIP HORIZONTAL ##############
     Private Sub FlipHorizontalToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlipHorizontalToolStripMenuItem.Click
         If PictureBox1.Image IsNot Nothing Then
-            PictureBox1.Image.RotateFlip(System.Drawing.RotateFlipType.RotateNoneFlipX)
+            Dim turned As Image = PictureBox1.Image.Clone()
+            turned.RotateFlip(System.Drawing.RotateFlipType.RotateNoneFlipX)
+            PictureBox1.Image = turned
             PictureBox1.Refresh()
         End If
         statusLabel()
@@ -184,7 +193,9 @@ Public Class Form1
         If PictureBox1.Image IsNot Nothing Then
             ' Rotating 180 degrees and then flipping on X is the same as a vertical flip; the size
             ' is unchanged, so there is no resize.
-            PictureBox1.Image.RotateFlip(System.Drawing.RotateFlipType.Rotate180FlipX)
+            Dim turned As Image = PictureBox1.Image.Clone()
+            turned.RotateFlip(System.Drawing.RotateFlipType.Rotate180FlipX)
+            PictureBox1.Image = turned
             PictureBox1.Refresh()
         End If
         statusLabel()

@@ -131,31 +131,33 @@ Public Class Form1Tests
         Assert.Equal("About", caption)
     End Sub
 
+    ''' <summary>Whether the 8 x 8 block around pixel (x, y) of the shown picture is the white one.</summary>
+    Private Function White(x As Integer, y As Integer) As Boolean
+        Return Shown().GetPixel(x, y).R > 200
+    End Function
+
     <Fact>
-    Public Sub Rotate_SwapsTheSidesAndMovesPixels()
-        OpenMarked()
+    Public Sub RotateAndFlip_MoveTheCornerOfAPaintedJpg()
+        ' 24 x 16, black but for a white 8 x 8 block in the top-left corner, painted as on screen.
+        Open(".jpg", ImageFormat.Jpeg, Enumerable.Range(0, 16).Select(Function(y) Enumerable.Range(0, 24).Select(Function(x) If(x < 8 AndAlso y < 8, 255, 0)).ToArray()).ToArray())
+        form.Refresh()
         form.RotateLeftToolStripMenuItem.PerformClick()
-        Assert.Equal(New Size(2, 4), form.PictureBox1.Size)
-        Assert.Equal("(2, 4)", form.ToolStripStatusLabel1.Text)
-        Assert.Equal(255, Shown().GetPixel(0, 3).R)
+        Assert.Equal(New Size(16, 24), form.PictureBox1.Size)
+        Assert.Equal("(16, 24)", form.ToolStripStatusLabel1.Text)
+        Assert.True(White(3, 20))
 
         form.RotateRightToolStripMenuItem.PerformClick()
         form.RotateRightToolStripMenuItem.PerformClick()
-        Assert.Equal(New Size(2, 4), form.PictureBox1.Size)
-        Assert.Equal(255, Shown().GetPixel(1, 0).R)
-    End Sub
+        Assert.Equal(New Size(16, 24), form.PictureBox1.Size)
+        Assert.True(White(12, 3))
 
-    <Fact>
-    Public Sub Flip_MovesPixels()
-        ' Each flip gets a picture of its own: this host's libgdiplus leaves a 32-bit bitmap
-        ' unflipped once it has been painted.
-        OpenMarked()
+        form.SmoothToolStripMenuItem.PerformClick()
         form.FlipHorizontalToolStripMenuItem.PerformClick()
-        Assert.Equal(255, Shown().GetPixel(3, 0).R)
-        OpenMarked()
+        Assert.True(White(3, 3))
         form.FlipVerticalToolStripMenuItem.PerformClick()
-        Assert.Equal(255, Shown().GetPixel(0, 1).R)
-        Assert.Equal(New Size(4, 2), form.PictureBox1.Size)
+        Assert.True(White(3, 20))
+        Assert.False(White(3, 3))
+        Assert.Equal(New Size(16, 24), form.PictureBox1.Size)
     End Sub
 
     <Fact>
