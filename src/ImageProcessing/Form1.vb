@@ -2,8 +2,8 @@ Namespace ImageProcessing
 Public Class Form1
 
     ''' <summary>
-    ''' w and h keep the pixel size of the image as opened, so Normal can restore it; zoom counts
-    ''' the doublings applied since then.
+    ''' w and h keep the pixel size of the image as opened and turned, so Normal can restore it;
+    ''' zoom counts the doublings applied since then.
     ''' </summary>
     Private w, h, zoom As Int32
     Const MAX As Int32 = 3
@@ -17,6 +17,8 @@ Public Class Form1
         Dim bm As Bitmap = New Bitmap(img, Convert.ToInt32(img.Width * size), Convert.ToInt32(img.Height * size))
         Dim gr As Graphics = Graphics.FromImage(bm)
         gr.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+        gr.DrawImage(img, 0, 0, bm.Width, bm.Height)
+        gr.Dispose()
         Return bm
     End Function
 
@@ -82,9 +84,11 @@ Public Class Form1
 
             ' A copy is shown, as Sharpen and Smooth show one: Mono does not paint a 24-bit picture
             ' from a file at its own size. Image.FromFile keeps the file open until the loaded
-            ' image is collected, and a load failure falls into the empty Catch, leaving the
-            ' previous picture.
-            PictureBox1.Image = New Bitmap(Image.FromFile(OpenFileDialog1.FileName))
+            ' image is disposed, so it is disposed once copied. A load failure is reported, and
+            ' the previous picture stays.
+            Using file As Image = Image.FromFile(OpenFileDialog1.FileName)
+                PictureBox1.Image = New Bitmap(file)
+            End Using
 
             zoom = 0
             w = PictureBox1.Image.Width
@@ -95,7 +99,7 @@ Public Class Form1
             statusLabel()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -142,22 +146,26 @@ Public Class Form1
         Catch err As NullReferenceException
             MessageBox.Show("Not opened file!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     '############## MENU ROTATE LEFT ##############
     Private Sub RotateLeftToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RotateLeftToolStripMenuItem.Click
         If PictureBox1.Image IsNot Nothing Then
-            ' Rotating swaps the bitmap's width and height, so the control's sides are swapped to
-            ' keep the aspect ratio under StretchImage. Each turn and flip works on a fresh clone:
-            ' under Mono, RotateFlip of a picture already painted crashes or does nothing.
+            ' Rotating swaps the bitmap's width and height, so the control's sides, and w and h for
+            ' Normal, are swapped to keep the aspect ratio under StretchImage. Each turn and flip
+            ' works on a fresh clone: under Mono, RotateFlip of a picture already painted crashes
+            ' or does nothing.
             Dim turned As Image = PictureBox1.Image.Clone()
             turned.RotateFlip(System.Drawing.RotateFlipType.Rotate270FlipNone)
             PictureBox1.Image = turned
             Dim aux As Integer = PictureBox1.Width
             PictureBox1.Width = PictureBox1.Height
             PictureBox1.Height = aux
+            aux = w
+            w = h
+            h = aux
             PictureBox1.Refresh()
         End If
         statusLabel()
@@ -172,6 +180,9 @@ Public Class Form1
             Dim aux As Integer = PictureBox1.Width
             PictureBox1.Width = PictureBox1.Height
             PictureBox1.Height = aux
+            aux = w
+            w = h
+            h = aux
             PictureBox1.Refresh()
         End If
         statusLabel()
@@ -272,6 +283,7 @@ Public Class Form1
                     Next
                 Next
             End With
+            current.Dispose()
             statusLabel()
         End If
     End Sub
@@ -302,6 +314,7 @@ Public Class Form1
                     Next
                 Next
             End With
+            current.Dispose()
             ' The displayed bitmap was changed by SetPixel after it was assigned, so it is
             ' repainted here.
             PictureBox1.Refresh()

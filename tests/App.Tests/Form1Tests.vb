@@ -81,7 +81,7 @@ Public Class Form1Tests
 
         Dim broken = Path.Combine(folder, "broken.jpg")
         File.WriteAllText(broken, "not a picture")
-        Answer(Choose(broken))
+        Answer(Choose(broken), Press("OK"))
         form.OpenToolStripMenuItem.PerformClick()
         Assert.Same(picture, form.PictureBox1.Image)
     End Sub
@@ -103,7 +103,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub SaveAs_WithoutPicture_SaysNotOpened()
+    Public Sub SaveAs_WithoutPictureOrFolder_ShowsAnError()
         Dim caption As String = Nothing
         Answer(Choose(Path.Combine(folder, "none.bmp")), Sub(box)
                                                               caption = box.Text
@@ -112,6 +112,15 @@ Public Class Form1Tests
         form.SaveAsToolStripMenuItem.PerformClick()
         Assert.Equal("Error", caption)
         Assert.False(File.Exists(Path.Combine(folder, "none.bmp")))
+
+        OpenMarked()
+        caption = Nothing
+        Answer(Choose(Path.Combine(folder, "missing", "none.bmp")), Sub(box)
+                                                                         caption = box.Text
+                                                                         Press("OK")(box)
+                                                                     End Sub)
+        form.SaveAsToolStripMenuItem.PerformClick()
+        Assert.Equal("Error", caption)
     End Sub
 
     <Fact>
@@ -181,6 +190,12 @@ Public Class Form1Tests
         Click(MouseButtons.Left)
         Click(MouseButtons.Left)
         Assert.Equal(New Size(4, 2), form.PictureBox1.Size)
+
+        ' Normal keeps the sides of the turned picture.
+        form.RotateLeftToolStripMenuItem.PerformClick()
+        form.ZoomInToolStripMenuItem.PerformClick()
+        form.NormalToolStripMenuItem.PerformClick()
+        Assert.Equal(New Size(2, 4), form.PictureBox1.Size)
     End Sub
 
     <Fact>
