@@ -350,6 +350,12 @@ namespace ImageProcessing
 				  }
 				}
 			}
+
+			gray.Dispose();
+			black.Dispose();
+			red.Dispose();
+			green.Dispose();
+			blue.Dispose();
 		}
 
 		/// <summary>
@@ -589,7 +595,7 @@ namespace ImageProcessing
 				else if( k > (int)j )
 					lut[k] = 255;
 				else
-					lut[k] = (uint)(254 * (k - (int)i)) / (j - i);
+					lut[k] = (uint)(255 * (k - (int)i)) / (j - i);
 			}
 			
 			RGB rgb, yuv;

@@ -180,9 +180,11 @@ namespace ImageProcessing
 
 
 			Cursor = Cursors.WaitCursor;
-			// The undo copy is pushed here for every band operation. The filter and edge methods
-			// below rely on this and push nothing themselves.
-			arrUndoBimap.Add(bmp.Clone());
+			// The undo copy is pushed here for every band operation but the histogram ones, whose
+			// methods push their own for the toolbar's drop-down. The filter and edge methods below
+			// rely on this and push nothing themselves.
+			if(band != BandHistogram)
+				arrUndoBimap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 
 			// Dispatch is by the item's display text. Renaming an item in InitOutlookBar without
@@ -248,8 +250,8 @@ namespace ImageProcessing
 
 			panelMain.AutoScroll=true;
 			// A band operation may change the bitmap size (the Fourier transforms do), so the
-			// scroll extent is reset from the result.
-			panelMain.AutoScrollMinSize = new Size(bmp.Width, bmp.Height);
+			// scroll extent is reset from the result at the current zoom.
+			panelMain.AutoScrollMinSize = new Size((int)(bmp.Width*arrZoom[ZoomIndex]),(int)(bmp.Height*arrZoom[ZoomIndex]));
 			panelMain.Invalidate();
 			
    			DateTime end=new DateTime();
@@ -1087,7 +1089,9 @@ namespace ImageProcessing
 					if( saveFileDialog.ShowDialog() == DialogResult.OK)
 					{
 						string filename = saveFileDialog.FileName;
-						bmp.Save(filename);
+						// The dialog adds the chosen type's extension to a name typed without one.
+						bmp.Save(filename, System.IO.Path.GetExtension(filename).ToLower() == ".bmp" ?
+							System.Drawing.Imaging.ImageFormat.Bmp : System.Drawing.Imaging.ImageFormat.Jpeg);
 					}
 					break;
 				case "Undo":
@@ -1195,9 +1199,9 @@ namespace ImageProcessing
 				oldPoint.Y=e.Y;
 			}
 			// Subtracting the negative scroll position turns panel coordinates into coordinates on
-			// the scrolled canvas.
-			x = e.X - this.panelMain.AutoScrollPosition.X;
-            y = e.Y - this.panelMain.AutoScrollPosition.Y;
+			// the scrolled canvas, and dividing by the zoom factor into pixels of the bitmap.
+			x = (int)((e.X - this.panelMain.AutoScrollPosition.X) / arrZoom[ZoomIndex]);
+            y = (int)((e.Y - this.panelMain.AutoScrollPosition.Y) / arrZoom[ZoomIndex]);
 			statusBarPanelPos.Text="(x,y)=("+x.ToString()+","+y.ToString()+")";
 			if(bmp!=null)
 				if(x<bmp.Width && y<bmp.Height && x>0 && y>0)
@@ -1231,65 +1235,76 @@ namespace ImageProcessing
 			{
 				Filters.Threshold(bmp,(byte)gldlg.Value);				
 			}      
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemInvert_Click(object sender, System.EventArgs e)
 		{
 			this.Invert();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemAdjust_Click(object sender, System.EventArgs e)
 		{
 			this.ColorFilter();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemSharpen_Click(object sender, System.EventArgs e)
 		{
 			this.Sharpen();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 		private void cntxtmenuItemBright_Click(object sender, System.EventArgs e)
 		{
 			this.Brightness();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemEmboss_Click(object sender, System.EventArgs e)
 		{
 			this.EmbossLaplascian();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemMeanRemove_Click(object sender, System.EventArgs e)
 		{
 			this.MeanRemoval();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
 		private void cntxtmenuItemStretch_Click(object sender, System.EventArgs e)
 		{
 			this.Stretch();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();			
 		}
 
 		private void cntxtmenuItemEqual_Click(object sender, System.EventArgs e)
 		{
 			this.Equalize();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();			
 		}
 
 		private void cntxtmenuItemNorm_Click(object sender, System.EventArgs e)
 		{
 			this.Normalize();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();			
 		}
 
 		private void menuItemNew_Click(object sender, System.EventArgs e)
 		{
             NewImage();
+			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
 
@@ -1309,11 +1324,13 @@ namespace ImageProcessing
 		private void menuItemUndo_Click(object sender, System.EventArgs e)
 		{
 			Undo();
+			m_bCalcHistogram = true;
 		}
 
 		private void menuItemRedo_Click(object sender, System.EventArgs e)
 		{
 			Redo();
+			m_bCalcHistogram = true;
 		}
 		
 		private void menuItemHisStretch_Click(object sender, System.EventArgs e)
@@ -1430,7 +1447,8 @@ namespace ImageProcessing
 			if(openFileDialog.ShowDialog()==DialogResult.OK)
 			{
 				bmp.Dispose();
-				bmp= new Bitmap(openFileDialog.FileName);
+				// Read from a copy in memory, so the file is not kept locked while it is shown.
+				bmp= new Bitmap(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(openFileDialog.FileName)));
 				int widh=bmp.Width;
 				int height=bmp.Height;
 				System.Drawing.Imaging.PixelFormat format = bmp.PixelFormat;
@@ -1488,6 +1506,7 @@ namespace ImageProcessing
 		unsafe public void RGBtoGrayscale()
 		{
             arrUndoBimap.Add(bmp.Clone());
+			tlbBttUndo.Enabled=true;
 			System.Drawing.Imaging.BitmapData bmData = bmp.LockBits(new Rectangle(0, 0, bmp.Width, bmp.Height), System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 			int stride = bmData.Stride;
 			System.IntPtr Scan0 = bmData.Scan0;
@@ -1668,8 +1687,9 @@ namespace ImageProcessing
 			arrUndoBimap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			// The histogram is recalculated here only while m_bCalcHistogram is set, and the flag
-			// is then cleared. Otherwise the statistics last computed by the dispatcher, the
-			// toolbar or File > Open are used.
+			// is then cleared. The context menus, File > New and Edit > Undo and Redo set it, as
+			// they change the picture without recalculating. Otherwise the statistics last
+			// computed by the dispatcher, the toolbar or File > Open are used.
 			if(m_bCalcHistogram)
 			{
 				m_histogram.CalcHistogram(bmp,true,true,true,true);

@@ -21,6 +21,7 @@ namespace S04_Projet
 
             for (int x = 0; x < menuItems.Length; x++)
             {
+                Console.SetCursorPosition(xOffset, yOffset + x);
                 Console.WriteLine((selectedIndex == x ? ">> " : "   ") + menuItems[x]);
             }
 
@@ -30,7 +31,8 @@ namespace S04_Projet
 
             do
             {
-                ckey = Console.ReadKey();
+                // The key is not echoed, so no character lands beside the marker.
+                ckey = Console.ReadKey(true);
 
                 // Erase the two-character marker at the old row before the index changes; the
                 // third column of the prefix is already blank.

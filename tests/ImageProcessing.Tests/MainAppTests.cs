@@ -80,6 +80,15 @@ public class MainAppTests : AppTest
 		{
 			Assert.Equal(Color.FromArgb(200, 40, 10), saved.GetPixel(0, 0));
 		}
+
+		// A bitmap file saved under the Jpeg type is written as a JPEG.
+		fileName = Path.Combine(folder, "saved.jpg");
+		Ui.Answer(Ui.Choose(fileName));
+		Ui.Toolbar(app, "tlbBttSave");
+		using (var saved = new Bitmap(fileName))
+		{
+			Assert.Equal(System.Drawing.Imaging.ImageFormat.Jpeg, saved.RawFormat);
+		}
 	}
 
 	[Fact]
@@ -112,27 +121,34 @@ public class MainAppTests : AppTest
 		Ui.Click(app, "menuItemHisStretch_Click");
 		Assert.InRange(Bmp.GetPixel(0, 0).G, 0, 1);
 		Assert.InRange(Bmp.GetPixel(1, 0).G, 126, 128);
-		Assert.InRange(Bmp.GetPixel(2, 0).G, 254, 255);
+		Assert.Equal(255, Bmp.GetPixel(2, 0).G);
 	}
 
 	[Fact]
-	public void Equalize_AfterOpenFromTheMenu_UsesTheOpenedPicture()
+	public void Equalize_UsesTheOpenedOrChangedPicture()
 	{
 		Open(Ui.Gray(new[] { 100, 200 }));
 		Ui.Click(app, "menuItemHisEqual_Click");
 		// Cumulative counts 1 and 2 of 2 give 127.5, rounded to 128, and 255.
 		Assert.InRange(Bmp.GetPixel(0, 0).G, 127, 129);
 		Assert.InRange(Bmp.GetPixel(1, 0).G, 254, 255);
+
+		// Inverted by the context menu to 155 and 55, whose counts are taken afresh.
+		Open(Ui.Gray(new[] { 100, 200 }));
+		Ui.Click(app, "cntxtmenuItemInvert_Click");
+		Ui.Click(app, "menuItemHisEqual_Click");
+		Assert.InRange(Bmp.GetPixel(0, 0).G, 254, 255);
+		Assert.InRange(Bmp.GetPixel(1, 0).G, 127, 129);
 	}
 
 	[Fact]
-	public void Normalize_MapsTheFirstAndLastBinsTo0And254()
+	public void Normalize_MapsTheFirstAndLastBinsTo0And255()
 	{
 		Open(Ui.Gray(new[] { 100, 150, 200 }));
 		Ui.Click(app, "menuItemHisNorm_Click");
 		Assert.InRange(Bmp.GetPixel(0, 0).G, 0, 1);
 		Assert.InRange(Bmp.GetPixel(1, 0).G, 126, 128);
-		Assert.InRange(Bmp.GetPixel(2, 0).G, 253, 254);
+		Assert.Equal(255, Bmp.GetPixel(2, 0).G);
 	}
 
 	[Fact]
@@ -154,7 +170,7 @@ public class MainAppTests : AppTest
 		Ui.Click(app, "cntxtmenuItemNorm_Click");
 		Assert.Equal(0, Bmp.GetPixel(0, 0).G);
 		Assert.InRange(Bmp.GetPixel(1, 0).G, 0, 1);
-		Assert.InRange(Bmp.GetPixel(98, 0).G, 253, 254);
+		Assert.Equal(255, Bmp.GetPixel(98, 0).G);
 		Assert.Equal(255, Bmp.GetPixel(99, 0).G);
 	}
 
