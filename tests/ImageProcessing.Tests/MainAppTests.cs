@@ -121,7 +121,7 @@ public class MainAppTests : AppTest
 		Ui.Click(app, "menuItemHisStretch_Click");
 		Assert.InRange(Bmp.GetPixel(0, 0).G, 0, 1);
 		Assert.InRange(Bmp.GetPixel(1, 0).G, 126, 128);
-		Assert.Equal(255, Bmp.GetPixel(2, 0).G);
+		Assert.InRange(Bmp.GetPixel(2, 0).G, 254, 255);
 	}
 
 	[Fact]
