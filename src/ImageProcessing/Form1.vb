@@ -229,7 +229,7 @@ Public Class Form1
         statusLabel()
     End Sub
 
-    '############## MENU VIEW SMALL ##############
+    '############## MENU VIEW ZOOM OUT ##############
     Private Sub ZoomOutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomOutToolStripMenuItem.Click
         ZoomOut()
         statusLabel()
@@ -271,9 +271,9 @@ Public Class Form1
                         ' CInt makes the subtraction Integer; Byte minus Byte would overflow when
                         ' the neighbour is brighter. Pixel 100 with upper-left 80 gives 100 + 0.5
                         ' * 20 = 110. Green uses 0.7.
-                        R = .GetPixel(x, y).R + 0.5 * (CInt(.GetPixel(x, y).R) - .GetPixel(x - dy, y - dx).R)
-                        G = .GetPixel(x, y).G + 0.7 * (CInt(.GetPixel(x, y).G) - .GetPixel(x - dy, y - dx).G)
-                        B = .GetPixel(x, y).B + 0.5 * (CInt(.GetPixel(x, y).B) - .GetPixel(x - dy, y - dx).B)
+                        R = .GetPixel(x, y).R + 0.5 * (CInt(.GetPixel(x, y).R) - .GetPixel(x - dx, y - dy).R)
+                        G = .GetPixel(x, y).G + 0.7 * (CInt(.GetPixel(x, y).G) - .GetPixel(x - dx, y - dy).G)
+                        B = .GetPixel(x, y).B + 0.5 * (CInt(.GetPixel(x, y).B) - .GetPixel(x - dx, y - dy).B)
                         ' Clamping keeps the value in 0..255, which Color.FromArgb requires: 250
                         ' with neighbour 100 would give 325.
                         R = Math.Min(Math.Max(R, 0), 255)
