@@ -191,7 +191,7 @@ namespace ImageProcessing
 			ApplyConv3x3( bmp, new ConvMatrix( new int[,] { { -1, -1, -1 }, { -1, 9, -1 }, { -1, -1, -1 } }, 1, 0 ) );
 		}
 
-		public static void EmbossLaplascian( Bitmap bmp )
+		public static void EmbossLaplacian( Bitmap bmp )
 		{
 			// The offset lifts flat areas to middle gray.
 			ApplyConv3x3( bmp, new ConvMatrix( new int[,] { { -1, 0, -1 }, { 0, 4, 0 }, { -1, 0, -1 } }, 1, 127 ) );

@@ -73,7 +73,7 @@ namespace ImageProcessing
 		private System.Windows.Forms.ToolBarButton toolBarButton5;
 		private System.Windows.Forms.ToolBarButton tlbBttAbout;
 		private System.Windows.Forms.ToolBarButton tlbBttExit;
-		private System.Windows.Forms.MenuItem cntxtmenuItemTreshold;
+		private System.Windows.Forms.MenuItem cntxtmenuItemThreshold;
 		private System.Windows.Forms.MenuItem cntxtmenuItemInvert;
 		private System.Windows.Forms.MenuItem cntxtmenuItemAdjust;
 		private System.Windows.Forms.MenuItem menuItem13;
@@ -104,8 +104,8 @@ namespace ImageProcessing
         private Point refPosition = new Point();
 		private bool bTransformed;
 		private bool bGrayscale;
-		private ArrayList arrUndoBimap;
-		private ArrayList arrRedoBimap;
+		private ArrayList arrUndoBitmap;
+		private ArrayList arrRedoBitmap;
 
 		private double[] arrZoom = { 0.1, 0.25, 0.5, 1.0, 2.0, 3.0, 4.0, 5.0,
 									   6.0, 8.0 };
@@ -135,8 +135,8 @@ namespace ImageProcessing
 			bmp = new Bitmap(panelMain.Width, panelMain.Height);
 			bmpConvert = new Bitmap(panelMain.Width, panelMain.Height);
 			fft = new Fourier();
-			arrUndoBimap = new ArrayList();
-			arrRedoBimap = new ArrayList();
+			arrUndoBitmap = new ArrayList();
+			arrRedoBitmap = new ArrayList();
 			bGrayscale = false;
 			m_histogram.CalcHistogram(bmp, true, true,true, true);
 			
@@ -184,7 +184,7 @@ namespace ImageProcessing
 			// methods push their own for the toolbar's drop-down. The filter and edge methods below
 			// rely on this and push nothing themselves.
 			if(band != BandHistogram)
-				arrUndoBimap.Add(bmp.Clone());
+				arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 
 			// Dispatch is by the item's display text. Renaming an item in InitOutlookBar without
@@ -359,7 +359,7 @@ namespace ImageProcessing
 			this.tlbBttConvert = new System.Windows.Forms.ToolBarButton();
 			this.tlbBttColor = new System.Windows.Forms.ToolBarButton();
 			this.cntxtMenuColor = new System.Windows.Forms.ContextMenu();
-			this.cntxtmenuItemTreshold = new System.Windows.Forms.MenuItem();
+			this.cntxtmenuItemThreshold = new System.Windows.Forms.MenuItem();
 			this.cntxtmenuItemInvert = new System.Windows.Forms.MenuItem();
 			this.cntxtmenuItemAdjust = new System.Windows.Forms.MenuItem();
 			this.menuItem13 = new System.Windows.Forms.MenuItem();
@@ -937,7 +937,7 @@ namespace ImageProcessing
 			// cntxtMenuColor
 			// 
 			this.cntxtMenuColor.MenuItems.AddRange(new System.Windows.Forms.MenuItem[] {
-																						   this.cntxtmenuItemTreshold,
+																						   this.cntxtmenuItemThreshold,
 																						   this.cntxtmenuItemInvert,
 																						   this.cntxtmenuItemAdjust,
 																						   this.menuItem13,
@@ -946,11 +946,11 @@ namespace ImageProcessing
 																						   this.cntxtmenuItemEmboss,
 																						   this.cntxtmenuItemMeanRemove});
 			// 
-			// cntxtmenuItemTreshold
+			// cntxtmenuItemThreshold
 			// 
-			this.cntxtmenuItemTreshold.Index = 0;
-			this.cntxtmenuItemTreshold.Text = "Threshold";
-			this.cntxtmenuItemTreshold.Click += new System.EventHandler(this.cntxtmenuItemTreshold_Click);
+			this.cntxtmenuItemThreshold.Index = 0;
+			this.cntxtmenuItemThreshold.Text = "Threshold";
+			this.cntxtmenuItemThreshold.Click += new System.EventHandler(this.cntxtmenuItemThreshold_Click);
 			// 
 			// cntxtmenuItemInvert
 			// 
@@ -1225,9 +1225,9 @@ namespace ImageProcessing
 		/// Context-menu actions do not go through outlookBar_ItemClicked, so each one pushes its
 		/// own undo copy. The dialog's range is 0..255, and its value is cast to a byte.
 		/// </summary>
-		private void cntxtmenuItemTreshold_Click(object sender, System.EventArgs e)
+		private void cntxtmenuItemThreshold_Click(object sender, System.EventArgs e)
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			GetLevelDialog gldlg = new GetLevelDialog(0, 255, 127);
             gldlg.Text = "Select Threshold Level";
@@ -1268,7 +1268,7 @@ namespace ImageProcessing
 
 		private void cntxtmenuItemEmboss_Click(object sender, System.EventArgs e)
 		{
-			this.EmbossLaplascian();
+			this.EmbossLaplacian();
 			m_bCalcHistogram = true;
 			panelMain.Invalidate();
 		}
@@ -1449,19 +1449,19 @@ namespace ImageProcessing
 				bmp.Dispose();
 				// Read from a copy in memory, so the file is not kept locked while it is shown.
 				bmp= new Bitmap(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(openFileDialog.FileName)));
-				int widh=bmp.Width;
+				int width=bmp.Width;
 				int height=bmp.Height;
 				System.Drawing.Imaging.PixelFormat format = bmp.PixelFormat;
-				statusBarPanelInfo.Text="Width="+widh.ToString()+" Height="+height.ToString()+"  "+format.ToString();
+				statusBarPanelInfo.Text="Width="+width.ToString()+" Height="+height.ToString()+"  "+format.ToString();
 				panelMain.AutoScroll=true;
-				panelMain.AutoScrollMinSize = new Size(widh, height);
+				panelMain.AutoScrollMinSize = new Size(width, height);
 				bGrayscale = false;
 				bTransformed = false;
 
 				tlbBttUndo.Enabled=false;
 				tlbBttRedo.Enabled=false;
-				arrUndoBimap.Clear();
-				arrRedoBimap.Clear();
+				arrUndoBitmap.Clear();
+				arrRedoBitmap.Clear();
 			}
 		}
 
@@ -1472,13 +1472,13 @@ namespace ImageProcessing
 		/// </summary>
 		private void Undo()
 		{
-			int idx=arrUndoBimap.Count;
+			int idx=arrUndoBitmap.Count;
 			if(idx==0)
 				return;
 			tlbBttRedo.Enabled=true;
-			arrRedoBimap.Add(bmp.Clone());
-			bmp= (Bitmap)arrUndoBimap[idx-1];
-			arrUndoBimap.RemoveAt(idx-1);
+			arrRedoBitmap.Add(bmp.Clone());
+			bmp= (Bitmap)arrUndoBitmap[idx-1];
+			arrUndoBitmap.RemoveAt(idx-1);
 			if(idx-1==0)
 				tlbBttUndo.Enabled=false;
 			panelMain.Invalidate();
@@ -1486,13 +1486,13 @@ namespace ImageProcessing
 
 		private void Redo()
 		{
-			int idx=arrRedoBimap.Count;
+			int idx=arrRedoBitmap.Count;
 			if(idx==0)
 				return;
 			tlbBttUndo.Enabled=true;
-			arrUndoBimap.Add(bmp.Clone());
-			bmp= (Bitmap)arrRedoBimap[idx-1];
-			arrRedoBimap.RemoveAt(idx-1);
+			arrUndoBitmap.Add(bmp.Clone());
+			bmp= (Bitmap)arrRedoBitmap[idx-1];
+			arrRedoBitmap.RemoveAt(idx-1);
 			if(idx-1==0)
 				tlbBttRedo.Enabled=false;			
 			panelMain.Invalidate();
@@ -1505,7 +1505,7 @@ namespace ImageProcessing
 		/// </summary>
 		unsafe public void RGBtoGrayscale()
 		{
-            arrUndoBimap.Add(bmp.Clone());
+            arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			System.Drawing.Imaging.BitmapData bmData = bmp.LockBits(new Rectangle(0, 0, bmp.Width, bmp.Height), System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 			int stride = bmData.Stride;
@@ -1550,7 +1550,7 @@ namespace ImageProcessing
 
 		public void Invert()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			Filters.Invert(bmp);
 		}
@@ -1632,7 +1632,7 @@ namespace ImageProcessing
 
 		public void ColorFilter()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 
 			ColorInputDialog colorInputDialog = new ColorInputDialog();
@@ -1647,14 +1647,14 @@ namespace ImageProcessing
 
 		public void Sharpen()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			Filters.Sharpen(bmp);
 		}
 	
 		public void Brightness()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 
 			// The brightness offset ranges from -255 to 255 and starts at 0.
@@ -1670,21 +1670,21 @@ namespace ImageProcessing
 
 		public void MeanRemoval()
 		{			
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			Filters.MeanRemoval(bmp);
 		}
 		
-		public void EmbossLaplascian()
+		public void EmbossLaplacian()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
-			Filters.EmbossLaplascian(bmp);
+			Filters.EmbossLaplacian(bmp);
 		}
 
 		public void Equalize()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			// The histogram is recalculated here only while m_bCalcHistogram is set, and the flag
 			// is then cleared. The context menus, File > New and Edit > Undo and Redo set it, as
@@ -1701,7 +1701,7 @@ namespace ImageProcessing
 
 		public void Stretch()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			bmp = m_histogram.Stretch(bmp);
             
@@ -1709,7 +1709,7 @@ namespace ImageProcessing
 
 		public void Normalize()
 		{
-			arrUndoBimap.Add(bmp.Clone());
+			arrUndoBitmap.Add(bmp.Clone());
 			tlbBttUndo.Enabled=true;
 			// Normalize always recomputes the histogram from the current bitmap before applying
 			// it.
@@ -1775,10 +1775,10 @@ namespace ImageProcessing
 		{
 			fft.FourierForward(ref bmp);
 			bTransformed = true;
-			int widh=bmp.Width;
+			int width=bmp.Width;
 			int height=bmp.Height;
 			System.Drawing.Imaging.PixelFormat format = bmp.PixelFormat;
-			statusBarPanelInfo.Text="Width="+widh.ToString()+" Height="+height.ToString()+"  "+format.ToString();
+			statusBarPanelInfo.Text="Width="+width.ToString()+" Height="+height.ToString()+"  "+format.ToString();
 		}
 
 		public void IFFT()
@@ -1795,10 +1795,10 @@ namespace ImageProcessing
 			}
 			bTransformed = false;
 
-			int widh=bmp.Width;
+			int width=bmp.Width;
 			int height=bmp.Height;
 			System.Drawing.Imaging.PixelFormat format = bmp.PixelFormat;
-			statusBarPanelInfo.Text="Width="+widh.ToString()+" Height="+height.ToString()+"  "+format.ToString();
+			statusBarPanelInfo.Text="Width="+width.ToString()+" Height="+height.ToString()+"  "+format.ToString();
 		}
 
 	}

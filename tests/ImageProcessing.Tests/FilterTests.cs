@@ -65,14 +65,14 @@ public class FilterTests : AppTest
 	{
 		Open(Ui.Gray(new[] { 99, 100, 200 }));
 		Ui.Answer(Ui.Values("numericUpDown", 100));
-		Ui.Click(app, "cntxtmenuItemTreshold_Click");
+		Ui.Click(app, "cntxtmenuItemThreshold_Click");
 		Assert.Equal(Color.FromArgb(0, 0, 0), Bmp.GetPixel(0, 0));
 		Assert.Equal(Color.FromArgb(255, 255, 255), Bmp.GetPixel(1, 0));
 		Assert.Equal(Color.FromArgb(255, 255, 255), Bmp.GetPixel(2, 0));
 
 		Open(Ui.Gray(new[] { 99, 100, 200 }));
 		Ui.Answer(Ui.Press("Cancel"));
-		Ui.Click(app, "cntxtmenuItemTreshold_Click");
+		Ui.Click(app, "cntxtmenuItemThreshold_Click");
 		Assert.Equal(99, Bmp.GetPixel(0, 0).G);
 	}
 

@@ -57,8 +57,8 @@ public class MainAppTests : AppTest
 		Open(Colour());
 		Assert.Equal("Width=3 Height=2  " + Bmp.PixelFormat, Ui.Get<StatusBarPanel>(app, "statusBarPanelInfo").Text);
 		Assert.Equal(Color.FromArgb(200, 40, 10), Bmp.GetPixel(0, 0));
-		Assert.Empty(Ui.Get<ArrayList>(app, "arrUndoBimap"));
-		Assert.Empty(Ui.Get<ArrayList>(app, "arrRedoBimap"));
+		Assert.Empty(Ui.Get<ArrayList>(app, "arrUndoBitmap"));
+		Assert.Empty(Ui.Get<ArrayList>(app, "arrRedoBitmap"));
 		Assert.False(Ui.Get<ToolBarButton>(app, "tlbBttUndo").Enabled);
 		Assert.False(Ui.Get<ToolBarButton>(app, "tlbBttRedo").Enabled);
 
