@@ -431,7 +431,7 @@ namespace ImageProcessing
 
 					// With min 50, max 200 and luma 125, this gives 75 * 255 / 150 = 127.5, stored
 					// as 127.
-					double temp = (double)( gray - min ) * ( (right - left) / (max - min) );
+					double temp = ( gray - min ) * ( (right - left) / (max - min) );
 					
 					if( temp < 0 )
 						temp = 0;

@@ -101,7 +101,6 @@ namespace ImageProcessing
 		private System.Windows.Forms.MenuItem menuItemCustom;
 
 		private Point oldPoint = new Point();
-        private Point refPosition = new Point();
 		private bool bTransformed;
 		private bool bGrayscale;
 		private ArrayList arrUndoBitmap;
@@ -171,9 +170,7 @@ namespace ImageProcessing
 
 		private void outlookBar_ItemClicked(OutlookBarBand band, OutlookBarItem item)
 		{
-			DateTime start=new DateTime();
-
-			start=DateTime.Now;
+			DateTime start=DateTime.Now;
 			tmProcess=0;
 			
 			long tm1=start.Ticks;
@@ -254,9 +251,7 @@ namespace ImageProcessing
 			panelMain.AutoScrollMinSize = new Size((int)(bmp.Width*arrZoom[ZoomIndex]),(int)(bmp.Height*arrZoom[ZoomIndex]));
 			panelMain.Invalidate();
 			
-   			DateTime end=new DateTime();
-
-			end=DateTime.Now;
+			DateTime end=DateTime.Now;
 
 			long tm2=end.Ticks;
 
@@ -1525,11 +1520,10 @@ namespace ImageProcessing
 				{
 					for(int x=0; x < bmp.Width; ++x )
 					{   
-						// In 24bpp memory the byte order is blue, green, red. So r holds blue and
-						// b holds red, which is why 0.299 is applied to b. All three bytes then
+						// In 24bpp memory the byte order is blue, green, red. All three bytes then
 						// get the same gray value.
-						r=*p; g=*(p+1); b=*(p+2);
-						*p++ = *p++= *p++=(byte)(0.299*b+0.587*g+0.114*r);
+						b=*p; g=*(p+1); r=*(p+2);
+						*p++ = *p++= *p++=(byte)(0.299*r+0.587*g+0.114*b);
 					}
 					p += nOffset;
 				}
