@@ -135,7 +135,7 @@ namespace ImageProcessing
 																		0,
 																		0,
 																		0});
-			this.numericUpDown.TextChanged += new System.EventHandler(this.numericUpDown_TextChanged);
+			this.numericUpDown.ValueChanged += new System.EventHandler(this.numericUpDown_ValueChanged);
 			// 
 			// label1
 			// 
@@ -168,12 +168,12 @@ namespace ImageProcessing
 
 		private void trackBar_Scroll(object sender, System.EventArgs e)
 		{
-			// Scroll is raised only by user movement, so the text change this causes does not loop
+			// Scroll is raised only by user movement, so the value change this causes does not loop
 			// back here.
 			numericUpDown.Value = trackBar.Value;			
 		}
 
-		private void numericUpDown_TextChanged(object sender, System.EventArgs e)
+		private void numericUpDown_ValueChanged(object sender, System.EventArgs e)
 		{
 			trackBar.Value = (int)numericUpDown.Value;
 		}

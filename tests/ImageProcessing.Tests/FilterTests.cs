@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 using UtilityLibrary.WinControls;
 using Xunit;
@@ -74,6 +75,20 @@ public class FilterTests : AppTest
 		Ui.Answer(Ui.Press("Cancel"));
 		Ui.Click(app, "cntxtmenuItemThreshold_Click");
 		Assert.Equal(99, Bmp.GetPixel(0, 0).G);
+
+		Open(Ui.Gray(new[] { 59, 60 }));
+		Ui.Answer(dialog =>
+		{
+			// A key at a time over the selected default, as a user types.
+			var field = Ui.All(dialog).OfType<TextBox>().First();
+			field.SelectAll();
+			foreach (char key in "60")
+				field.SelectedText = key.ToString();
+			Ui.Press("OK")(dialog);
+		});
+		Ui.Click(app, "cntxtmenuItemThreshold_Click");
+		Assert.Equal(0, Bmp.GetPixel(0, 0).G);
+		Assert.Equal(255, Bmp.GetPixel(1, 0).G);
 	}
 
 	[Fact]
